@@ -11,7 +11,7 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' Every member reads and writes the gv_ globals. m_logger is whichever writer the last caller set.
 ''' </summary>
-Module Storage
+Public Module Storage
     '
     Private m_logger As IO.StreamWriter = Nothing
     'Convalida la lettura dei file gestiti da GSysFile
@@ -313,6 +313,7 @@ Module Storage
                                                                ACUseparato(1)
                             WriteLogLine("[>>>ERROR<<<]... AthinDefaultPort non numerico: " & _
                                          ACUseparato(1))
+                            sview.Close()
                             Return ShowAnomaly(105)
                         End If
                         WriteLogLine("assume acuhostipname...: " & gv_gistallersysdata.AcuHostIPName)
@@ -335,6 +336,7 @@ Module Storage
                                                                FZserverseparato(1)
                             WriteLogLine("[>>>ERROR<<<]... FZserverDefaultPort non numerico: " & _
                                          FZserverseparato(1))
+                            sview.Close()
                             Return ShowAnomaly(106)
                         End If
                         WriteLogLine("assume FZserverHostIP.....: " & gv_gistallersysdata.FZserverHostIP)
@@ -369,6 +371,7 @@ Module Storage
                                                                    xval.ToString
                                 WriteLogLine("[>>>ERROR<<<]... Tipo Terminal Service non gestito: " & _
                                              xval.ToString)
+                                sview.Close()
                                 Return ShowAnomaly(107)
                         End Select
                         WriteLogLine("assume terminalservice: " & gv_gistallersysdata.TerminalServiceType.ToString)
@@ -398,6 +401,7 @@ Module Storage
                                                                successive(1)
                             WriteLogLine("[>>>ERROR<<<]... DebugLevel sconosciuto: " & _
                                          successive(1))
+                            sview.Close()
                             Return ShowAnomaly(108)
                         End If
                         Select Case gv_gistallersysdata.GistDebugLevel
@@ -416,6 +420,7 @@ Module Storage
                                                                    gv_gistallersysdata.GistDebugLevel.ToString
                                 WriteLogLine("[>>>ERROR<<<]... DebugLevel sconosciuto: " & _
                                              gv_gistallersysdata.GistDebugLevel.ToString)
+                                sview.Close()
                                 Return ShowAnomaly(109)
                         End Select
                         WriteLogLine("assume debuglevel: " & gv_gistallersysdata.DebugLevel.ToString)
@@ -460,7 +465,7 @@ Module Storage
         End Try
     End Function
     '
-    Private Function UpdateGISTALLERSYS(ByVal p_logger As IO.StreamWriter) As Boolean
+    Public Function UpdateGISTALLERSYS(ByVal p_logger As IO.StreamWriter) As Boolean
         ' Rebuilds the whole file from the parsed fields in a fixed order, not from
         ' GISTALLERSYSLines. For the four composite tags, only the raw text fields are written:
         ' GISACUCONNECTION, GISFZSERVER, GISTERMSRV and GISDEBUGLEVEL. AcuHostIPName, the port
