@@ -22,11 +22,15 @@ Public Class GetPut
             Return m_fileName
         End Get
         Set(ByVal p_value As String)
-            m_fileName = p_value
-            m_lines.Clear()
-            If File.Exists(p_value) Then
-                m_lines.AddRange(File.ReadAllLines(p_value))
-            End If
+            Try
+                m_fileName = p_value
+                m_lines.Clear()
+                If File.Exists(p_value) Then
+                    m_lines.AddRange(File.ReadAllLines(p_value))
+                End If
+            Catch ex As Exception
+                Throw
+            End Try
         End Set
     End Property
     '
@@ -39,39 +43,47 @@ Public Class GetPut
     'Valore di EntryName in [SectionName], DefaultValue se manca file, sezione o voce
     Public ReadOnly Property GetValue() As String
         Get
-            Dim v_first As Integer = FindSection()
-            If v_first < 0 Then
-                Return DefaultValue
-            End If
-            Dim v_line As Integer = FindEntry(v_first)
-            If v_line < 0 Then
-                Return DefaultValue
-            End If
-            Return m_lines(v_line).Substring(m_lines(v_line).IndexOf("="c) + 1).Trim
+            Try
+                Dim v_first As Integer = FindSection()
+                If v_first < 0 Then
+                    Return DefaultValue
+                End If
+                Dim v_line As Integer = FindEntry(v_first)
+                If v_line < 0 Then
+                    Return DefaultValue
+                End If
+                Return m_lines(v_line).Substring(m_lines(v_line).IndexOf("="c) + 1).Trim
+            Catch ex As Exception
+                Throw
+            End Try
         End Get
     End Property
     '
     'Sostituisce la voce, o la aggiunge alla sua sezione, o aggiunge la sezione
     Public Sub PutValue()
-        Dim v_newline As String = EntryName & "=" & SetValue
-        Dim v_first As Integer = FindSection()
-        If v_first < 0 Then
-            m_lines.Add("[" & SectionName & "]")
-            m_lines.Add(v_newline)
-            Return
-        End If
-        Dim v_line As Integer = FindEntry(v_first)
-        If v_line >= 0 Then
-            m_lines(v_line) = v_newline
-            Return
-        End If
-        'Dopo l'ultima riga non vuota della sezione
-        Dim v_last As Integer = v_first - 1
-        For i As Integer = v_first To m_lines.Count - 1
-            If IsSection(m_lines(i)) Then Exit For
-            If m_lines(i).Trim.Length > 0 Then v_last = i
-        Next
-        m_lines.Insert(v_last + 1, v_newline)
+        Try
+            Dim v_newline As String = EntryName & "=" & SetValue
+            Dim v_first As Integer = FindSection()
+            If v_first < 0 Then
+                m_lines.Add("[" & SectionName & "]")
+                m_lines.Add(v_newline)
+                Return
+            End If
+            Dim v_line As Integer = FindEntry(v_first)
+            If v_line >= 0 Then
+                m_lines(v_line) = v_newline
+                Return
+            End If
+            'Dopo l'ultima riga non vuota della sezione
+            Dim v_last As Integer = v_first - 1
+            For i As Integer = v_first To m_lines.Count - 1
+                If IsSection(m_lines(i)) Then Exit For
+                If m_lines(i).Trim.Length > 0 Then v_last = i
+            Next
+            m_lines.Insert(v_last + 1, v_newline)
+        Catch ex As Exception
+            Throw
+        End Try
     End Sub
     '
     'Scrive FileName con le righe in memoria
