@@ -36,22 +36,21 @@ Public Class GistallerSysTests
 
     <Fact>
     Public Sub Get_GISTALLERSYS_returns_False_on_each_anomaly_and_closes_the_file()
-        Dim v_many As Func(Of String, Integer, IEnumerable(Of String)) =
-            Function(p_line, p_count) Enumerable.Repeat(p_line, p_count)
-        Dim v_cases As New List(Of Tuple(Of Func(Of String, IEnumerable(Of String)), String)) From {
-            Tuple.Create(Of Func(Of String, IEnumerable(Of String)), String)(Function(r) v_many(";", 129), "File GISTALLER_V8.SYS anomalo"),
-            Tuple.Create(Of Func(Of String, IEnumerable(Of String)), String)(Function(r) v_many("@PROP::PRODUCT=X", 33), "File GISTALLER_V8.SYS anomalo"),
-            Tuple.Create(Of Func(Of String, IEnumerable(Of String)), String)(Function(r) v_many("@PROP::APPLISTART=X", 33), "File GISTALLER_V8.SYS anomalo"),
-            Tuple.Create(Of Func(Of String, IEnumerable(Of String)), String)(Function(r) {"@PROP::ACUCONNECTION=localhost:x"}, "AthinDefaultPort non numerico: x"),
-            Tuple.Create(Of Func(Of String, IEnumerable(Of String)), String)(Function(r) {"@PROP::FZSERVER=localhost:y"}, "FZserverDefaultPort non numerico: y"),
-            Tuple.Create(Of Func(Of String, IEnumerable(Of String)), String)(Function(r) {"@PROP::TERMSRV=2"}, "Tipo Terminal Service non gestito: 2"),
-            Tuple.Create(Of Func(Of String, IEnumerable(Of String)), String)(Function(r) {"@PROP::DEBUGLEVEL=alto"}, "DebugLevel sconosciuto: alto"),
-            Tuple.Create(Of Func(Of String, IEnumerable(Of String)), String)(Function(r) {"@PROP::DEBUGLEVEL=5"}, "DebugLevel sconosciuto: 5")}
+        'Righe del file e ErrorMessage atteso, 102-109
+        Dim v_cases As (Lines As IEnumerable(Of String), Message As String)() = {
+            (Enumerable.Repeat(";", 129), "File GISTALLER_V8.SYS anomalo"),
+            (Enumerable.Repeat("@PROP::PRODUCT=X", 33), "File GISTALLER_V8.SYS anomalo"),
+            (Enumerable.Repeat("@PROP::APPLISTART=X", 33), "File GISTALLER_V8.SYS anomalo"),
+            ({"@PROP::ACUCONNECTION=localhost:x"}, "AthinDefaultPort non numerico: x"),
+            ({"@PROP::FZSERVER=localhost:y"}, "FZserverDefaultPort non numerico: y"),
+            ({"@PROP::TERMSRV=2"}, "Tipo Terminal Service non gestito: 2"),
+            ({"@PROP::DEBUGLEVEL=alto"}, "DebugLevel sconosciuto: alto"),
+            ({"@PROP::DEBUGLEVEL=5"}, "DebugLevel sconosciuto: 5")}
         For Each v_case In v_cases
-            NewRoot(v_case.Item1)
+            NewRoot(Function(r) v_case.Lines)
             gv_IsInitialized = False
             Assert.False(Get_GISTALLERSYS(m_logger))
-            Assert.Equal(v_case.Item2, gv_gistallersysdata.ErrorMessage)
+            Assert.Equal(v_case.Message, gv_gistallersysdata.ErrorMessage)
             Assert.False(gv_gistallersysdata.IsValid)
             Assert.False(gv_IsInitialized)
             'Il file non resta aperto
