@@ -47,7 +47,7 @@ Public Class GistallerSysTests
             ({"@PROP::DEBUGLEVEL=alto"}, "DebugLevel sconosciuto: alto"),
             ({"@PROP::DEBUGLEVEL=5"}, "DebugLevel sconosciuto: 5")}
         For Each v_case In v_cases
-            NewRoot(Function(r) v_case.Lines)
+            NewRoot(Function(p_root) v_case.Lines)
             gv_IsInitialized = False
             Assert.False(Get_GISTALLERSYS(m_logger))
             Assert.Equal(v_case.Message, gv_gistallersysdata.ErrorMessage)
@@ -64,7 +64,7 @@ Public Class GistallerSysTests
 
     <Fact>
     Public Sub ModifyOneTagLine_and_Set_GistallerSysLines_repair_a_wrong_tag()
-        NewRoot(Function(r) SampleLines(r).Select(Function(l) l.Replace("TERMSRV=1", "TERMSRV=2")))
+        NewRoot(Function(p_root) SampleLines(p_root).Select(Function(p_line) p_line.Replace("TERMSRV=1", "TERMSRV=2")))
         Assert.False(Get_GISTALLERSYS(m_logger))
         Assert.True(ModifyOneTagLine("TERMSRV=", "0"))
         Assert.True(Set_GistallerSysLines(m_logger))
