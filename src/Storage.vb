@@ -19,6 +19,7 @@ Public Module Storage
         ' Parses gsys__gistallersysPath into gv_gistallersysdata. Returns True once parsed. On a
         ' known anomaly it returns False through ShowAnomaly with ErrorMessage set, and other
         ' failures throw. gv_IsInitialized is set only on full success.
+        Dim sview As IO.StreamReader = Nothing
         Try
             If gv_TraceOn Then
                 ' MsgBox blocks until dismissed, so with gv_TraceOn every traced call waits for
@@ -65,7 +66,7 @@ Public Module Storage
                 End If
                 '
                 Dim v_TotLines As Integer = 0
-                Dim sview As New IO.StreamReader(gsys__gistallersysPath)
+                sview = New IO.StreamReader(gsys__gistallersysPath)
                 Dim readline As String
                 Do
                     readline = sview.ReadLine
@@ -435,9 +436,6 @@ Public Module Storage
                 WriteLogLine("GISAPPLIDRIVE=" & .GISAPPLIDRIVE)
                 '
                 .LineCount = v_TotLines
-                ' IsValid becomes True before the root directories are derived. If the lines below
-                ' throw, IsValid stays True while gv_IsInitialized stays False.
-                .IsValid = True
                 '
                 If .GISYSTEMDIR.Substring(0, 1) = k__dsp Then
                     .ElvoVexRootDir = .GISYSTEMDRIVE & k__dsp
@@ -454,13 +452,19 @@ Public Module Storage
                     ' for both forms.
                     .AppliRootDir = .GISAPPLIDRIVE & k__dsp & .GISAPPLIDIR
                 End If
-                '
+                ' IsValid becomes True only once the root directories are derived. If the lines
+                ' above throw, IsValid and gv_IsInitialized both stay False.
+                .IsValid = True
                 gv_IsInitialized = True
             End With
             '
             'gv_gistallersysdata aggiornato
             Return True
         Catch ex As Exception
+            'Il file non resta aperto
+            If sview IsNot Nothing Then
+                sview.Close()
+            End If
             Throw
         End Try
     End Function
@@ -470,9 +474,9 @@ Public Module Storage
         ' GISTALLERSYSLines. For the four composite tags, only the raw text fields are written:
         ' GISACUCONNECTION, GISFZSERVER, GISTERMSRV and GISDEBUGLEVEL. AcuHostIPName, the port
         ' numbers and DebugLevel are never written, so edits must go into the raw fields. PRODUCT
-        ' and APPLISTART lines are not written at all. The file must already exist, since
-        ' SetAttributes is called on it first. If the Windows user is not in the Administrator
-        ' role, the method returns False and leaves the file untouched.
+        ' and APPLISTART lines follow DVDLEVEL, up to ProductCount and AppliSTARTCount. The file
+        ' must already exist, since SetAttributes is called on it first. If the Windows user is
+        ' not in the Administrator role, the method returns False and leaves the file untouched.
         Try
             If gv_TraceOn Then
                 MsgBox("[TraceOn UpdateGISTALLERSYS()]")
@@ -520,6 +524,7 @@ Public Module Storage
             writelver.WriteLine("[SECTION_VERSION]")
             writelver.WriteLine("@PROP::GSYSMINIMAL=" & gv_gistallersysdata.GSYSMINIMAL)
             writelver.WriteLine("@PROP::DVDLEVEL=" & gv_gistallersysdata.GISDVDLEVEL)
+            WriteProductLines(writelver)
             writelver.WriteLine("[SECTION_OS]")
             writelver.WriteLine("@PROP::OSDESC=" & gv_gistallersysdata.GISOSDESC)
             writelver.WriteLine("@PROP::OSLABEL=" & gv_gistallersysdata.GISOSLABEL)
@@ -572,11 +577,11 @@ Public Module Storage
     '
     'riscrive il file con le righe in memoria
     Public Function Set_GistallerSysLines(ByVal p_logger As IO.StreamWriter) As Boolean
-        ' Writes GISTALLERSYSLines back verbatim, typically after ModifyOneTagLine edits. If the
-        ' Windows user is not in the Administrator role, it returns False and leaves the file
-        ' untouched. Unlike UpdateGISTALLERSYS, it always replaces m_logger with p_logger and
-        ' never opens or closes a log. With gv_LoggingOn set, p_logger must therefore not be
-        ' Nothing.
+        ' Writes GISTALLERSYSLines back verbatim, then the PRODUCT and APPLISTART lines, typically
+        ' after ModifyOneTagLine edits. If the Windows user is not in the Administrator role, it
+        ' returns False and leaves the file untouched. Unlike UpdateGISTALLERSYS, it always
+        ' replaces m_logger with p_logger and never opens or closes a log. With gv_LoggingOn set,
+        ' p_logger must therefore not be Nothing.
         Try
             If gv_TraceOn Then
                 MsgBox("[TraceOn Set_GistallerSysLines()]")
@@ -611,19 +616,19 @@ Public Module Storage
             ' Without AutoFlush, lines stay buffered until Close.
             Dim i_line As String
             For Each i_line In gv_gistallersysdata.GISTALLERSYSLines
-                ' Writing stops at the first Nothing or whitespace-only entry, not at LineCount.
-                ' Get_GISTALLERSYS stores blank lines like any other line, so every line that
-                ' followed a blank line in the file is left out of the rewrite. When the array is
+                ' Writing stops at the first Nothing entry, after the last stored line. Blank
+                ' lines are stored like any other line and written back. When the array is
                 ' full, the always-empty index 128 ends the loop.
-                If i_line Is Nothing OrElse _
-                   i_line.Trim.Length = 0 Then
-                    'la riga è vuota: fine delle righe
+                If i_line Is Nothing Then
+                    'nessuna riga: fine delle righe
                     Exit For
                 End If
                 '
                 WriteLogLine(">> writeline >> " & i_line)
                 writelver.WriteLine(i_line)
             Next
+            'PRODUCT e APPLISTART non stanno in GISTALLERSYSLines
+            WriteProductLines(writelver)
             writelver.Close()
             '
             IO.File.SetAttributes(gsys__gistallersysPath, (IO.FileAttributes.ReadOnly Or _
@@ -1316,6 +1321,22 @@ Public Module Storage
             Throw
         End Try
     End Function
+    '
+    'Scrive le righe PRODUCT e APPLISTART lette da Get_GISTALLERSYS
+    Private Sub WriteProductLines(ByVal p_writer As IO.StreamWriter)
+        Try
+            With gv_gistallersysdata
+                For i As Integer = 0 To .ProductCount - 1
+                    p_writer.WriteLine("@PROP::PRODUCT=" & .GISPRODUCT(i))
+                Next
+                For i As Integer = 0 To .AppliSTARTCount - 1
+                    p_writer.WriteLine("@PROP::APPLISTART=" & .GISAPPLISTART(i))
+                Next
+            End With
+        Catch ex As Exception
+            Throw
+        End Try
+    End Sub
     '
     Private Sub WriteLogLine(ByVal p_line As String)
         Try

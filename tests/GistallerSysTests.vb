@@ -11,7 +11,7 @@ Public Class GistallerSysTests
         Assert.True(Get_GISTALLERSYS(m_logger))
         With gv_gistallersysdata
             Assert.True(.IsValid)
-            Assert.Equal(20, .LineCount)
+            Assert.Equal(21, .LineCount)
             Assert.Equal("[SECTION_VERSION]", .GISTALLERSYSLines(1))
             Assert.Equal(2, .ProductCount)
             Assert.Equal("GISTUDIO", .GISPRODUCT(1))
@@ -69,7 +69,12 @@ Public Class GistallerSysTests
         Assert.True(ModifyOneTagLine("TERMSRV=", "0"))
         Assert.True(Set_GistallerSysLines(m_logger))
         Assert.True(Get_GISTALLERSYS(m_logger))
-        Assert.Equal(e__TerminalServices.NotActive, gv_gistallersysdata.TerminalServiceType)
+        'Le righe dopo la riga vuota, i prodotti e gli APPLISTART restano
+        With gv_gistallersysdata
+            Assert.Equal(e__TerminalServices.NotActive, .TerminalServiceType)
+            Assert.Equal(2, .ProductCount)
+            Assert.Equal(1, .AppliSTARTCount)
+        End With
         Assert.Contains("@PROP::TERMSRV=0", File.ReadAllLines(gsys__gistallersysPath))
         'Tag sconosciuto
         Assert.False(ModifyOneTagLine("NOTAG=", "1"))
@@ -92,6 +97,8 @@ Public Class GistallerSysTests
             Assert.Equal(e__DebugLevel.Avanzato, .DebugLevel)
             Assert.Equal(e__SelCobolMode.SERVERCOBOL, .GISELCOBOLMODE)
             Assert.Equal(21, .FZserverDefaultPort)
+            Assert.Equal("GISTUDIO", .GISPRODUCT(1))
+            Assert.Equal("AB", .GISAPPLISTART(0))
         End With
     End Sub
 

@@ -21,6 +21,7 @@ Friend Module TestFiles
             "@PROP::PRODUCT=GIDESK",
             "@PROP::PRODUCT=GISTUDIO",
             "@PROP::APPLISTART=AB",
+            "",
             "[SECTION_OS]",
             "@PROP::OSPA=64",
             "[SECTION_DIRECTORY]",
