@@ -507,54 +507,54 @@ Public Module Storage
             'Devo inserire tutte le righe
             IO.File.SetAttributes(gsys__gistallersysPath, IO.FileAttributes.Normal)
             'SputaGISTALLER
-            Dim writelver As New IO.StreamWriter(gsys__gistallersysPath)
-            writelver.AutoFlush = True
-            writelver.WriteLine(";------------------------------------------------------------------------------------;")
-            writelver.WriteLine(";               NON MODIFICARE / COPIARE / CANCELLARE  QUESTO FILE !!                ;")
-            writelver.WriteLine(";                                                                                    ;")
-            writelver.WriteLine(";Le modifiche manuali impediranno il corretto funzionamento di GIS                   ;")
-            writelver.WriteLine(";                                                                                    ;")
-            writelver.WriteLine(";Copyright (C) 2005-2016 Valdetia Lab srl                                            ;")
-            writelver.WriteLine(";------------------------------------------------------------------------------------;")
+            Dim v_writer As New IO.StreamWriter(gsys__gistallersysPath)
+            v_writer.AutoFlush = True
+            v_writer.WriteLine(";------------------------------------------------------------------------------------;")
+            v_writer.WriteLine(";               NON MODIFICARE / COPIARE / CANCELLARE  QUESTO FILE !!                ;")
+            v_writer.WriteLine(";                                                                                    ;")
+            v_writer.WriteLine(";Le modifiche manuali impediranno il corretto funzionamento di GIS                   ;")
+            v_writer.WriteLine(";                                                                                    ;")
+            v_writer.WriteLine(";Copyright (C) 2005-2016 Valdetia Lab srl                                            ;")
+            v_writer.WriteLine(";------------------------------------------------------------------------------------;")
             ' The date and time text follows the current culture. The line starts with ';' and
             ' contains no tag, so the reader keeps it as a plain line.
-            writelver.WriteLine(";Last GSYSupdate: " & Now.ToLongDateString & " - " & Now.ToLongTimeString & ";")
-            writelver.WriteLine(";------------------------------------------------------------------------------------;")
+            v_writer.WriteLine(";Last GSYSupdate: " & Now.ToLongDateString & " - " & Now.ToLongTimeString & ";")
+            v_writer.WriteLine(";------------------------------------------------------------------------------------;")
             '
-            writelver.WriteLine("[SECTION_VERSION]")
-            writelver.WriteLine("@PROP::GSYSMINIMAL=" & gv_gistallersysdata.GSYSMINIMAL)
-            writelver.WriteLine("@PROP::DVDLEVEL=" & gv_gistallersysdata.GISDVDLEVEL)
-            WriteProductLines(writelver)
-            writelver.WriteLine("[SECTION_OS]")
-            writelver.WriteLine("@PROP::OSDESC=" & gv_gistallersysdata.GISOSDESC)
-            writelver.WriteLine("@PROP::OSLABEL=" & gv_gistallersysdata.GISOSLABEL)
-            writelver.WriteLine("@PROP::OSPRODUCT=" & gv_gistallersysdata.GISOSPRODUCT)
-            writelver.WriteLine("@PROP::OSSP=" & gv_gistallersysdata.GISOSSP)
-            writelver.WriteLine("@PROP::OSPA=" & gv_gistallersysdata.GISOSPA)
-            writelver.WriteLine("@PROP::OSLANGID=" & gv_gistallersysdata.GISOSLANGID)
-            writelver.WriteLine("[SECTION_DIRECTORY]")
-            writelver.WriteLine("@PROP::TEMP=%TEMP%")
-            writelver.WriteLine("@PROP::SYSTEMDRIVE=" & gv_gistallersysdata.GISYSTEMDRIVE)
-            writelver.WriteLine("@PROP::SYSTEMDIR=" & gv_gistallersysdata.GISYSTEMDIR)
-            writelver.WriteLine("@PROP::APPLIDRIVE=" & gv_gistallersysdata.GISAPPLIDRIVE)
-            writelver.WriteLine("@PROP::APPLIDIR=" & gv_gistallersysdata.GISAPPLIDIR)
-            writelver.WriteLine("[SECTION_COBOL]")
-            writelver.WriteLine("@PROP::GIDESKCOBOL=" & gv_gistallersysdata.GIDESKCOBOL)
-            writelver.WriteLine("@PROP::GIDESKCOBOL_LASTRUN=" & gv_gistallersysdata.GIDESKCOBOL_LASTRUN)
-            writelver.WriteLine("@PROP::SERVERCOBOL=" & gv_gistallersysdata.GISERVERCOBOL)
-            writelver.WriteLine("@PROP::SERVERCOBOL_LASTRUN=" & gv_gistallersysdata.GISERVERCOBOL_LASTRUN)
-            writelver.WriteLine("@PROP::SELCOBOLMODE=" & CType(gv_gistallersysdata.GISELCOBOLMODE, Int32).ToString)
-            writelver.WriteLine("@PROP::ACUCONNECTION=" & gv_gistallersysdata.GISACUCONNECTION)
-            writelver.WriteLine("[SECTION_FTP]")
-            writelver.WriteLine("@PROP::FZSERVER=" & gv_gistallersysdata.GISFZSERVER)
-            writelver.WriteLine("[SECTION_OPTIONS]")
-            writelver.WriteLine("@PROP::PREREQ=" & gv_gistallersysdata.GISPREREQ)
-            writelver.WriteLine("@PROP::TERMSRV=" & gv_gistallersysdata.GISTERMSRV)
-            writelver.WriteLine("@PROP::RESPRO=" & gv_gistallersysdata.GISRESPRO)
-            writelver.WriteLine("@PROP::DEBUGLEVEL=" & gv_gistallersysdata.GISDEBUGLEVEL)
+            v_writer.WriteLine("[SECTION_VERSION]")
+            v_writer.WriteLine("@PROP::GSYSMINIMAL=" & gv_gistallersysdata.GSYSMINIMAL)
+            v_writer.WriteLine("@PROP::DVDLEVEL=" & gv_gistallersysdata.GISDVDLEVEL)
+            WriteProductLines(v_writer)
+            v_writer.WriteLine("[SECTION_OS]")
+            v_writer.WriteLine("@PROP::OSDESC=" & gv_gistallersysdata.GISOSDESC)
+            v_writer.WriteLine("@PROP::OSLABEL=" & gv_gistallersysdata.GISOSLABEL)
+            v_writer.WriteLine("@PROP::OSPRODUCT=" & gv_gistallersysdata.GISOSPRODUCT)
+            v_writer.WriteLine("@PROP::OSSP=" & gv_gistallersysdata.GISOSSP)
+            v_writer.WriteLine("@PROP::OSPA=" & gv_gistallersysdata.GISOSPA)
+            v_writer.WriteLine("@PROP::OSLANGID=" & gv_gistallersysdata.GISOSLANGID)
+            v_writer.WriteLine("[SECTION_DIRECTORY]")
+            v_writer.WriteLine("@PROP::TEMP=%TEMP%")
+            v_writer.WriteLine("@PROP::SYSTEMDRIVE=" & gv_gistallersysdata.GISYSTEMDRIVE)
+            v_writer.WriteLine("@PROP::SYSTEMDIR=" & gv_gistallersysdata.GISYSTEMDIR)
+            v_writer.WriteLine("@PROP::APPLIDRIVE=" & gv_gistallersysdata.GISAPPLIDRIVE)
+            v_writer.WriteLine("@PROP::APPLIDIR=" & gv_gistallersysdata.GISAPPLIDIR)
+            v_writer.WriteLine("[SECTION_COBOL]")
+            v_writer.WriteLine("@PROP::GIDESKCOBOL=" & gv_gistallersysdata.GIDESKCOBOL)
+            v_writer.WriteLine("@PROP::GIDESKCOBOL_LASTRUN=" & gv_gistallersysdata.GIDESKCOBOL_LASTRUN)
+            v_writer.WriteLine("@PROP::SERVERCOBOL=" & gv_gistallersysdata.GISERVERCOBOL)
+            v_writer.WriteLine("@PROP::SERVERCOBOL_LASTRUN=" & gv_gistallersysdata.GISERVERCOBOL_LASTRUN)
+            v_writer.WriteLine("@PROP::SELCOBOLMODE=" & CType(gv_gistallersysdata.GISELCOBOLMODE, Int32).ToString)
+            v_writer.WriteLine("@PROP::ACUCONNECTION=" & gv_gistallersysdata.GISACUCONNECTION)
+            v_writer.WriteLine("[SECTION_FTP]")
+            v_writer.WriteLine("@PROP::FZSERVER=" & gv_gistallersysdata.GISFZSERVER)
+            v_writer.WriteLine("[SECTION_OPTIONS]")
+            v_writer.WriteLine("@PROP::PREREQ=" & gv_gistallersysdata.GISPREREQ)
+            v_writer.WriteLine("@PROP::TERMSRV=" & gv_gistallersysdata.GISTERMSRV)
+            v_writer.WriteLine("@PROP::RESPRO=" & gv_gistallersysdata.GISRESPRO)
+            v_writer.WriteLine("@PROP::DEBUGLEVEL=" & gv_gistallersysdata.GISDEBUGLEVEL)
             '
-            writelver.Close()
-            writelver = Nothing
+            v_writer.Close()
+            v_writer = Nothing
             ' Restores ReadOnly, Hidden and System. Every rewrite must clear these first, because
             ' StreamWriter cannot overwrite a read-only or hidden file.
             IO.File.SetAttributes(gsys__gistallersysPath, (IO.FileAttributes.ReadOnly Or _
@@ -611,7 +611,7 @@ Public Module Storage
             '
             IO.File.SetAttributes(gsys__gistallersysPath, IO.FileAttributes.Normal)
             'SputaGISTALLER
-            Dim writelver As New IO.StreamWriter(gsys__gistallersysPath)
+            Dim v_writer As New IO.StreamWriter(gsys__gistallersysPath)
             ' Attributes were cleared above so that this StreamWriter can overwrite the file.
             ' Without AutoFlush, lines stay buffered until Close.
             Dim i_line As String
@@ -625,11 +625,11 @@ Public Module Storage
                 End If
                 '
                 WriteLogLine(">> writeline >> " & i_line)
-                writelver.WriteLine(i_line)
+                v_writer.WriteLine(i_line)
             Next
             'PRODUCT e APPLISTART non stanno in GISTALLERSYSLines
-            WriteProductLines(writelver)
-            writelver.Close()
+            WriteProductLines(v_writer)
+            v_writer.Close()
             '
             IO.File.SetAttributes(gsys__gistallersysPath, (IO.FileAttributes.ReadOnly Or _
                                                            IO.FileAttributes.Hidden Or _
