@@ -949,17 +949,16 @@ Public Module Storage
             '20.10.05
             gv_gpSiglaIniGis = New GisIniFile.GetPut
             '
-            Dim v_gideskini_compl As String = gv_gideskini
             'CHeck file, if NOT EXISTS Create SECTION only
-            If Not File.Exists(v_gideskini_compl) Then
+            If Not File.Exists(gv_gideskini) Then
                 Dim FileProp As System.IO.StreamWriter
-                FileProp = New StreamWriter(v_gideskini_compl)
+                FileProp = New StreamWriter(gv_gideskini)
                 FileProp.WriteLine("[GIDESK]")
                 FileProp.WriteLine("[GIDESKTECNO]")
                 FileProp.WriteLine("[GISTALLER]")
                 FileProp.Close()
                 With gv_gpSiglaIniGis
-                    .FileName = v_gideskini_compl
+                    .FileName = gv_gideskini
                     '---------
                     ';Versione di GisDesk
                     '-------------------
@@ -1024,7 +1023,7 @@ Public Module Storage
                     If Not .IsLastOpOk Then
                         ' Only the outcome of Commit is checked. On failure the headers-only file
                         ' stays in place and ShowAnomaly(112) returns False.
-                        MsgBox("GSYS: Impossibile creare il file ini della sigla: " & v_gideskini_compl, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
+                        MsgBox("GSYS: Impossibile creare il file ini della sigla: " & gv_gideskini, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
                         Return ShowAnomaly(112)
                     End If
                     '    
@@ -1033,7 +1032,7 @@ Public Module Storage
             'Leggo il file ini, come minimo ci sarà la sola [GISTALLER]
             With gv_gpSiglaIniGis
                 'Sezione GIDESK
-                .FileName = v_gideskini_compl
+                .FileName = gv_gideskini
                 .SectionName = "GIDESK"
                 '.Versione="3.0.0116.0901"
                 .EntryName = "Versione"
